@@ -197,8 +197,8 @@ Friend Class frmMain
         'Select Folder
         dfs = New DialogFolderSelect(Me)
         With dfs
-            .Style = DialogFolderSelect.BffStyles.BIF_RETURNONLYFSDIRS Or _
-                    DialogFolderSelect.BffStyles.BIF_NEWDIALOGSTYLE
+            .Style = DialogFolderSelect.BffStyles.RestrictToFileSystem Or _
+                    DialogFolderSelect.BffStyles.NewDialogStyle
             .TopFolder = DialogFolderSelect.FolderID.Desktop
 
             If Not mstrCurrentPath Is Nothing Then
@@ -278,8 +278,8 @@ Friend Class frmMain
         'Select Folder
         dlgFolderSelect = New DialogFolderSelect(Me)
         With dlgFolderSelect
-            .Style = DialogFolderSelect.BffStyles.BIF_RETURNONLYFSDIRS Or _
-                    DialogFolderSelect.BffStyles.BIF_NEWDIALOGSTYLE
+            .Style = DialogFolderSelect.BffStyles.RestrictToFileSystem Or _
+                    DialogFolderSelect.BffStyles.NewDialogStyle
             .TopFolder = DialogFolderSelect.FolderID.Desktop
 
             If Not mstrCurrentPath Is Nothing Then
@@ -686,17 +686,17 @@ Friend Class frmMain
             With picDownLoaded
                 ' Kept hidden until it is sized, so the full-size image never shows.
                 .Visible = False
-                ' AutoSize first, so that Width and Height report the image's natural size.
+                ' AutoSize sizes the box once shown; the check reads the image's own natural size.
                 .SizeMode = PictureBoxSizeMode.AutoSize
                 .Image = System.Drawing.Image.FromStream(respStream)
 
-                If .Width > IMG_WIDTH_MAX Or _
-                        .Height > IMG_HEIGHT_MAX Then
+                If .Image.Width > IMG_WIDTH_MAX Or _
+                        .Image.Height > IMG_HEIGHT_MAX Then
 
 
                     .SizeMode = PictureBoxSizeMode.StretchImage
-                    intH = .Height
-                    intW = .Width
+                    intH = .Image.Height
+                    intW = .Image.Width
 
 
                     'Resize
