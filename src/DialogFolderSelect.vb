@@ -136,7 +136,7 @@ Friend Class DialogFolderSelect : Implements IDisposable
     Private Declare Function OleInitialize Lib "ole32" Alias "OleInitialize" _
         (ByVal pvReserved As IntPtr) As Integer
     Private Declare Function SHGetMalloc Lib "shell32" _
-        Alias "SHGetMalloc" (ByRef ppMalloc As IMalloc) As Int32
+        Alias "SHGetMalloc" (<Out()> ByRef ppMalloc As IMalloc) As Int32
     Private Declare Function SHBrowseForFolder Lib "shell32" _
         Alias "SHBrowseForFolder" (ByRef lpbi As BROWSEINFO) As IntPtr
     Private Declare Function SHGetPathFromIDList Lib "shell32" _
