@@ -30,10 +30,12 @@ Friend Class HttpConnection
     End Sub
 
     ''' <summary>
-    ''' Returns at once; the request runs on a pool thread.
+    ''' Returns at once; the request runs on a background thread of its own.
     ''' </summary>
     Public Sub SendRequestGET(ByVal httpReq As HttpWebRequest)
-        ThreadPool.QueueUserWorkItem(AddressOf Receive, httpReq)
+        Dim thrReceive As New Thread(AddressOf Receive)
+        thrReceive.IsBackground = True
+        thrReceive.Start(httpReq)
     End Sub
 
     Private Sub Receive(ByVal objRequest As Object)

@@ -110,9 +110,11 @@ Public Class DownloadTests
             Assert.Equal(0, d.Queued)
             Assert.Equal("Canceled: 001.jpg", d.Form.Text)
             Assert.Contains("[Cancel]", d.Log())
+            d.Pump(Function() d.Referers.ContainsKey("/slow/001.jpg"))
             d.Pump(Function() False, 2.5)
             Assert.False(File.Exists(Path.Combine(d.Folder, "001.jpg")))
             Assert.Equal("", d.Find(Of TextBox)("txtHeader").Text)
+            Assert.Null(d.Find(Of PictureBox)("picDownLoaded").Image)
             Assert.False(d.Referers.ContainsKey("/slow/002.jpg"))
         End Using
     End Sub

@@ -27,7 +27,8 @@ Friend Class Driver
         probe.Stop()
         mListener.Prefixes.Add(BaseUrl)
         mListener.Start()
-        Threading.ThreadPool.QueueUserWorkItem(AddressOf Serve)
+        Dim server As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+        server.Start()
         Directory.CreateDirectory(Folder)
         Directory.CreateDirectory(Path.GetDirectoryName(YadScript))
         File.WriteAllText(YadScript, "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.args""" & vbLf & "[ -s ""$0.answer"" ] && cat ""$0.answer""" & vbLf)
@@ -38,7 +39,7 @@ Friend Class Driver
         Form.Show()
     End Sub
 
-    Private Sub Serve(ByVal state As Object)
+    Private Sub Serve()
         Do
             Dim ctx As HttpListenerContext
             Try
@@ -51,6 +52,7 @@ Friend Class Driver
             If ctx.Request.Url.AbsolutePath.StartsWith("/slow/") Then Threading.Thread.Sleep(1500)
             If Pages.TryGetValue(ctx.Request.Url.AbsolutePath, page) Then
                 ctx.Response.ContentType = page.Key
+                ctx.Response.ContentLength64 = page.Value.Length
                 ctx.Response.OutputStream.Write(page.Value, 0, page.Value.Length)
             Else
                 ctx.Response.StatusCode = 404
