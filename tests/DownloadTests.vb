@@ -120,6 +120,23 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
+    Public Sub GoWithItemsQueuedAsksAndYesEmptiesTheQueue()
+        Using d As New Driver
+            d.Manual(d.BaseUrl & "slow/", 1, 3, d.Folder)
+            Dim message As String = Nothing
+            d.Answer(Function(box)
+                         message = Driver.MessageText(box)
+                         Return DialogResult.Yes
+                     End Function)
+            d.Find(Of ComboBox)("cboURL").Text = d.BaseUrl & "page.html"
+            d.Find(Of Button)("cmdGO").PerformClick()
+
+            Assert.Equal("URLs still in que.  Do you want cancel them?", message)
+            Assert.Equal(1, d.Queued)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithItemsQueuedLogsProgramTerminated()
         Using d As New Driver
             d.Pages("/slow/001.jpg") = New KeyValuePair(Of String, Byte())("image/jpeg", Jpeg)
