@@ -15,7 +15,7 @@ Friend Class Driver
     Public ReadOnly BaseUrl As String
     ''' <summary>Path to content type and body; other paths answer 404. Under /slow/ the answer waits.</summary>
     Public ReadOnly Pages As New Dictionary(Of String, KeyValuePair(Of String, Byte()))
-    '''<summary>Path of each request served to the Referer it carried.</summary>
+    ''' <summary>Path of each request served to the Referer it carried.</summary>
     Public ReadOnly Referers As New Concurrent.ConcurrentDictionary(Of String, String)
     Private ReadOnly mListener As New HttpListener
     Private Shared ReadOnly YadScript As String = Path.Combine(Path.GetTempPath(), "fake-yad-bin", "yad")
@@ -33,7 +33,9 @@ Friend Class Driver
         Directory.CreateDirectory(Path.GetDirectoryName(YadScript))
         File.WriteAllText(YadScript, "#!/bin/sh" & vbLf & "echo ""$@"" >> ""$0.args""" & vbLf & "[ -s ""$0.answer"" ] && cat ""$0.answer""" & vbLf)
         Diagnostics.Process.Start("chmod", "+x " & YadScript).WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", Path.GetDirectoryName(YadScript) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(Path.GetDirectoryName(YadScript) & ":") Then
+            Environment.SetEnvironmentVariable("PATH", Path.GetDirectoryName(YadScript) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        End If
         YadAnswer(Nothing)
         File.Delete(YadScript & ".args")
         Form.Show()
@@ -75,10 +77,10 @@ Friend Class Driver
         End Get
     End Property
 
-    '''<summary>
+    ''' <summary>
     ''' Clicks Manual with the URL box set to the prefix, composes From..To with format 000 and
     ''' sufix .jpg, takes every target and lets the fake yad pick the folder (Nothing: Cancel).
-    '''</summary>
+    ''' </summary>
     Public Sub Manual(ByVal prefix As String, ByVal numberFrom As Integer, ByVal numberTo As Integer, ByVal chosen As String)
         YadAnswer(chosen)
         Find(Of ComboBox)("cboURL").Text = prefix
@@ -86,7 +88,7 @@ Friend Class Driver
         Find(Of Button)("cmdDLJpgMan").PerformClick()
     End Sub
 
-    '''<summary>Fills Compose URL, clicks its OK and returns what the dialog then holds.</summary>
+    ''' <summary>Fills Compose URL, clicks its OK and returns what the dialog then holds.</summary>
     Public Shared Function Compose(ByVal dlg As Form, ByVal numberFrom As Integer, ByVal numberTo As Integer) As DialogResult
         dlg.Controls.Find("txtNumberStart", True)(0).Text = numberFrom.ToString()
         dlg.Controls.Find("txtNumberEnd", True)(0).Text = numberTo.ToString()
