@@ -50,18 +50,13 @@ Public Class DownloadTests
     <Fact>
     Public Sub ManualFromGreaterThanToKeepsComposeOpen()
         Using d As New Driver
-            Dim message As String = Nothing
             Dim keptOpen As Boolean
             d.Answer(Function(dlg)
                          keptOpen = Driver.Compose(dlg, 5, 1) = DialogResult.None AndAlso dlg.Visible
                          Return DialogResult.Cancel
-                     End Function,
-                     Function(box)
-                         message = Driver.MessageText(box)
-                         Return DialogResult.OK
-                     End Function)
+                     End Function, d.Reply(DialogResult.OK))
             d.Find(Of Button)("cmdDLJpgMan").PerformClick()
-            Assert.Equal("Start Number is greater than End Number", message)
+            Assert.Equal({"Start Number is greater than End Number"}, d.Messages)
             Assert.True(keptOpen)
             Assert.Equal(0, d.Queued)
         End Using
@@ -123,15 +118,11 @@ Public Class DownloadTests
     Public Sub GoWithItemsQueuedAsksAndYesEmptiesTheQueue()
         Using d As New Driver
             d.Manual(d.BaseUrl & "slow/", 1, 3, d.Folder)
-            Dim message As String = Nothing
-            d.Answer(Function(box)
-                         message = Driver.MessageText(box)
-                         Return DialogResult.Yes
-                     End Function)
+            d.Answer(d.Reply(DialogResult.Yes))
             d.Find(Of ComboBox)("cboURL").Text = d.BaseUrl & "page.html"
             d.Find(Of Button)("cmdGO").PerformClick()
 
-            Assert.Equal("URLs still in que.  Do you want cancel them?", message)
+            Assert.Equal({"URLs still in que.  Do you want cancel them?"}, d.Messages)
             Assert.Equal(1, d.Queued)
         End Using
     End Sub

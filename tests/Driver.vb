@@ -162,9 +162,18 @@ Friend Class Driver
         Next
     End Sub
 
-    ''' <summary>The text of a message box window (Mono's MessageBoxForm keeps it in msgbox_text).</summary>
-    Public Shared Function MessageText(ByVal box As Form) As String
-        Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+    ''' <summary>The texts of the message boxes answered by Reply, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>
+    ''' An answer for a message box: keeps its text (Mono's MessageBoxForm holds it in
+    ''' msgbox_text) and gives it the result.
+    ''' </summary>
+    Public Function Reply(ByVal result As DialogResult) As Func(Of Form, DialogResult)
+        Return Function(box)
+                   Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                   Return result
+               End Function
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

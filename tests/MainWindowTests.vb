@@ -53,13 +53,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub UnparsableUrlIsReportedAndNothingIsQueued()
         Using d As New Driver
-            Dim text As String = Nothing
-            d.Answer(Function(box)
-                         text = Driver.MessageText(box)
-                         Return DialogResult.OK
-                     End Function)
+            d.Answer(d.Reply(DialogResult.OK))
             d.Go("not a url")
-            Assert.Equal("URL cannot be recognized", text)
+            Assert.Equal({"URL cannot be recognized"}, d.Messages)
             Assert.Equal(0, d.Queued)
         End Using
     End Sub
