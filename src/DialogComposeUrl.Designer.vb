@@ -63,7 +63,6 @@ Friend Partial Class DialogComposeUrl
 		'
 		Me.cmdOk.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdOk.Cursor = System.Windows.Forms.Cursors.Default
-		Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.OK
 		Me.cmdOk.ForeColor = System.Drawing.SystemColors.ControlText
 		Me.cmdOk.Location = New System.Drawing.Point(272, 80)
 		Me.cmdOk.Name = "cmdOk"

@@ -23,8 +23,7 @@ Friend Partial Class DialogComposeUrl
 			mintNumberStart = CInt(txtNumberStart.Text)
 		Catch
 			MessageBox.Show("Invalid Start Number", "Input Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-			' Clearing DialogResult keeps the dialog open. cmdOk is set to return OK, so without
-			' this the form would close after an error.
+			' The dialog stays open after an error: only a fully built list sets DialogResult to OK.
 			Me.DialogResult = Windows.Forms.DialogResult.None
 			Exit Sub
 		End Try
@@ -62,6 +61,7 @@ Friend Partial Class DialogComposeUrl
 		mstrPrefix = txtPrefix.Text
 		mstrSufix = txtSufix.Text
 		mstrFormat = txtFormat.Text
+		Me.DialogResult = Windows.Forms.DialogResult.OK
 	End Sub
 	Private Sub DialogComposeUrl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		txtPrefix.Text = mstrPrefix

@@ -11,6 +11,7 @@
 #include <stdlib.h>
 #include <string.h>
 #include <unistd.h>
+#include <sys/stat.h>
 #include <sys/wait.h>
 
 #define MAX_PATH 260
@@ -110,6 +111,7 @@ static char *ChooseFolder(const char *start, const char *title)
 {
     char filename[MAX_PATH + 16], titleArg[MAX_PATH + 16], chosen[4096];
     int fds[2], status;
+    struct stat info;
     size_t length = 0;
     ssize_t got;
     pid_t pid;
@@ -135,7 +137,9 @@ static char *ChooseFolder(const char *start, const char *title)
     chosen[length] = '\0';
     while (length > 1 && (chosen[length - 1] == '\n' || chosen[length - 1] == '/'))
         chosen[--length] = '\0';
-    return length > 0 ? strdup(chosen) : NULL;
+    /* Like the shell's browser with RestrictToFileSystem, only an existing folder is handed back. */
+    if (length == 0 || stat(chosen, &info) != 0 || !S_ISDIR(info.st_mode)) return NULL;
+    return strdup(chosen);
 }
 
 char *SHBrowseForFolder(BROWSEINFO *lpbi)

@@ -50,12 +50,24 @@ Public Class DownloadTests
     <Fact>
     Public Sub ManualFromGreaterThanToKeepsComposeOpen()
         Using d As New Driver
-            Dim keptOpen As Boolean
+            Dim compose As Form = Nothing, keptOpen As Boolean
             d.Answer(Function(dlg)
-                         keptOpen = Driver.Compose(dlg, 5, 1) = DialogResult.None AndAlso dlg.Visible
-                         Return DialogResult.Cancel
+                         Driver.Compose(dlg, 5, 1)
+                         compose = dlg
+                         Return DialogResult.None
                      End Function, d.Reply(DialogResult.OK))
+            ' Ticks in Compose URL's own modal loop once the message box is answered, so it sees
+            ' the dialog only if ShowDialog has not returned.
+            Dim check As New Timer With {.Interval = 300}
+            AddHandler check.Tick, Sub()
+                                       If compose Is Nothing Then Return
+                                       check.Stop()
+                                       keptOpen = compose.Visible AndAlso compose.Controls.Find("txtNumberStart", True)(0).Text = "5"
+                                       compose.DialogResult = DialogResult.Cancel
+                                   End Sub
+            check.Start()
             d.Find(Of Button)("cmdDLJpgMan").PerformClick()
+            check.Dispose()
             Assert.Equal({"Start Number is greater than End Number"}, d.Messages)
             Assert.True(keptOpen)
             Assert.Equal(0, d.Queued)
