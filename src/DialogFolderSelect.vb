@@ -245,7 +245,7 @@ Friend Class DialogFolderSelect : Implements IDisposable
         Dim pidlReturn As IntPtr
         Dim pidlTopFolder As IntPtr
         ' Buffer the shell fills with the display name of the chosen item.
-        Dim pszPath As IntPtr = Marshal.AllocHGlobal(MAX_PATH)
+        Dim pszPath As IntPtr
         Dim ipMalloc As IMalloc
         Dim iJunk As Integer
 
@@ -258,6 +258,8 @@ Friend Class DialogFolderSelect : Implements IDisposable
 
         bi.hwndOwner = mfrmOwner.Handle
         bi.pidlTopFolder = pidlTopFolder
+        ' Allocated after the checks above, which throw.
+        pszPath = Marshal.AllocHGlobal(MAX_PATH)
         bi.pszDisplayName = pszPath
         bi.lpszTitle = mstrDescription
         bi.ulFlags = CInt(mbfsStyle)
@@ -364,12 +366,12 @@ Friend Class DialogFolderSelect : Implements IDisposable
         If Disposed = False Then
             If disposing Then
                 mfrmOwner = Nothing
-            Else
-                If mpidlStartFolder.Equals(IntPtr.Zero) = False Then
-                    SHGetMalloc(ipMalloc)
-                    ipMalloc.Free(mpidlStartFolder)
-                    mpidlStartFolder = IntPtr.Zero
-                End If
+            End If
+            ' The shell's ID list is freed whether or not Dispose was called directly.
+            If mpidlStartFolder.Equals(IntPtr.Zero) = False Then
+                SHGetMalloc(ipMalloc)
+                ipMalloc.Free(mpidlStartFolder)
+                mpidlStartFolder = IntPtr.Zero
             End If
         End If
         ' Set on every call, so repeated Dispose calls do nothing more. After this, public

@@ -9,7 +9,7 @@ Imports System.Threading
 ''' <summary>
 ''' Sends a GET in the background and raises its events on the owner's thread, so handlers may
 ''' touch controls. A handler that sets Cancel closes the response, and no further event comes
-''' for that request.
+''' for that request. The same holds for a request once a later one is sent.
 ''' </summary>
 Friend Class HttpConnection
 
@@ -24,6 +24,10 @@ Friend Class HttpConnection
     Public Event ErrorEncountered(ByVal sender As Object, ByVal e As HttpConErrorEventArgs)
 
     Private mobjOwner As ISynchronizeInvoke
+    ''' <summary>
+    ''' The request sent last; only its events are raised. Read and written on the owner's thread.
+    ''' </summary>
+    Private mobjCurrent As Object
 
     Public Sub New(ByVal objOwner As ISynchronizeInvoke)
         mobjOwner = objOwner
@@ -33,6 +37,7 @@ Friend Class HttpConnection
     ''' Returns at once; the request runs on a background thread of its own.
     ''' </summary>
     Public Sub SendRequestGET(ByVal httpReq As HttpWebRequest)
+        mobjCurrent = httpReq
         Dim thrReceive As New Thread(AddressOf Receive)
         thrReceive.IsBackground = True
         thrReceive.Start(httpReq)
@@ -49,7 +54,7 @@ Friend Class HttpConnection
             resp = CType(CType(objRequest, HttpWebRequest).GetResponse(), HttpWebResponse)
             e = New HttpConEventArgs(resp, New MemoryStream)
 
-            mobjOwner.Invoke(New Action(Sub() RaiseEvent HeaderReceived(Me, e)), Nothing)
+            mobjOwner.Invoke(New Action(Sub() If objRequest Is mobjCurrent Then RaiseEvent HeaderReceived(Me, e) Else e.Cancel = True), Nothing)
             If e.Cancel Then
                 resp.Close()
                 Return
@@ -61,7 +66,7 @@ Friend Class HttpConnection
                     If intRead <= 0 Then Exit Do
                     e.ResponseStream.Write(bytBuffer, 0, intRead)
 
-                    mobjOwner.Invoke(New Action(Sub() RaiseEvent DataReceiving(Me, e)), Nothing)
+                    mobjOwner.Invoke(New Action(Sub() If objRequest Is mobjCurrent Then RaiseEvent DataReceiving(Me, e) Else e.Cancel = True), Nothing)
                     If e.Cancel Then
                         resp.Close()
                         Return
@@ -70,12 +75,12 @@ Friend Class HttpConnection
             End Using
 
             ' The handler owns the response and the stream from here, and closes both.
-            mobjOwner.Invoke(New Action(Sub() RaiseEvent DataReceived(Me, e)), Nothing)
+            mobjOwner.Invoke(New Action(Sub() If objRequest Is mobjCurrent Then RaiseEvent DataReceived(Me, e) Else resp.Close()), Nothing)
 
         Catch ex As Exception
             If resp IsNot Nothing Then resp.Close()
             Try
-                mobjOwner.Invoke(New Action(Sub() RaiseEvent ErrorEncountered(Me, New HttpConErrorEventArgs)), Nothing)
+                mobjOwner.Invoke(New Action(Sub() If objRequest Is mobjCurrent Then RaiseEvent ErrorEncountered(Me, New HttpConErrorEventArgs)), Nothing)
             Catch
                 ' The owner has closed, so the request ends quietly.
             End Try

@@ -119,7 +119,8 @@ Friend Class frmMain
             cboURL.Items.Add(cboURL.Text)
         End If
 
-        ' Saying Yes empties the whole queue before the new URL is added.
+        ' Saying Yes empties the whole queue before the new URL is added, drops the transfer in
+        ' flight as Cancel does and restarts the timer, which that transfer had stopped.
         If Not mcolRequestQUE.Count = 0 Then
 
             resp = MessageBox.Show("URLs still in que.  Do you want cancel them?", _
@@ -129,7 +130,9 @@ Friend Class frmMain
             If resp = DialogResult.No Then
                 Return
             Else
+                mblnCancelRequested = True
                 mcolRequestQUE.Clear()
+                DownLoadReset()
             End If
         End If
 
@@ -421,7 +424,10 @@ Friend Class frmMain
                 End If
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, _
+                                "Save Error", _
+                                MessageBoxButtons.OK, _
+                                MessageBoxIcon.Error)
             End Try
         End With
         saveDlg.Dispose()
@@ -577,6 +583,9 @@ Friend Class frmMain
 
         End With
 
+        ' A cancel that found no transfer in flight is not left for this one. An earlier transfer
+        ' still running raises no more events once this request is sent.
+        mblnCancelRequested = False
         mhttpChannel.SendRequestGET(httpReq)
 
     End Sub
@@ -592,8 +601,11 @@ Friend Class frmMain
 
         ' FileMode.Create overwrites an existing file.
         Dim bnw As BinaryWriter = New BinaryWriter(infSaveFile.Open(FileMode.Create))
-        bnw.Write(bytContent)
-        bnw.Close()
+        Try
+            bnw.Write(bytContent)
+        Finally
+            bnw.Close()
+        End Try
 
     End Sub
 
@@ -606,7 +618,8 @@ Friend Class frmMain
 
         Dim mt As System.Text.RegularExpressions.Match
 
-        ' Rewound so that Image.FromStream reads the image from its first byte.
+        ' Rewound to its first byte. The picture is read from a stream of its own over these bytes,
+        ' since the caller closes respStream while the image still needs its stream.
         respStream.Position = 0
 
         'move to array
@@ -627,11 +640,11 @@ Friend Class frmMain
             Dim strCharSet As String
             'find charset from contenttype
             Dim rxContenttypeHeader As New Text.RegularExpressions. _
-                    Regex("(?<=charset=).*", _
+                    Regex("(?<=charset=""?)[^"";\s]+", _
                     RegexOptions.IgnoreCase Or _
                     RegexOptions.Multiline)
 
-            ' Everything after "charset=" in the Content-Type is taken as the name.
+            ' The name after "charset=" in the Content-Type, without quotes or the parameters after it.
             mt = rxContenttypeHeader.Match(resp.ContentType)
 
             If mt.Success Then
@@ -645,7 +658,7 @@ Friend Class frmMain
                 'Extract CharSet from Meta content version
                 Dim rxMatacontentVersion As New Text.RegularExpressions. _
                                                 Regex("<\s*meta\s*.*\s*content\s*=\s*" & _
-                                                """.*\s*charset\s*=\s*(?<1>.*)"".*>", _
+                                                """.*\s*charset\s*=\s*(?<1>[^"";\s]+)[^""]*"".*>", _
                                                 RegexOptions.IgnoreCase Or _
                                                 RegexOptions.Multiline)
 
@@ -660,8 +673,12 @@ Friend Class frmMain
             If strCharSet Is Nothing Then
                 strHTML = System.Text.Encoding.Default.GetString(bytContent)
             Else
-                ' GetEncoding throws if the charset name is not recognised.
-                strHTML = System.Text.Encoding.GetEncoding(strCharSet).GetString(bytContent)
+                ' GetEncoding throws if the charset name is not recognised; the default is used then.
+                Try
+                    strHTML = System.Text.Encoding.GetEncoding(strCharSet).GetString(bytContent)
+                Catch ex As ArgumentException
+                    strHTML = System.Text.Encoding.Default.GetString(bytContent)
+                End Try
             End If
 
             'Replace newline character to matching pair just to be handled by textbox
@@ -688,7 +705,7 @@ Friend Class frmMain
                 .Visible = False
                 ' AutoSize sizes the box once shown; the check reads the image's own natural size.
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = System.Drawing.Image.FromStream(respStream)
+                .Image = System.Drawing.Image.FromStream(New MemoryStream(bytContent))
 
                 If .Image.Width > IMG_WIDTH_MAX Or _
                         .Image.Height > IMG_HEIGHT_MAX Then

@@ -129,13 +129,23 @@ Public Class DownloadTests
     <Fact>
     Public Sub GoWithItemsQueuedAsksAndYesEmptiesTheQueue()
         Using d As New Driver
+            d.Pages("/slow/001.jpg") = New KeyValuePair(Of String, Byte())("image/jpeg", Jpeg)
+            d.Pages("/page.html") = New KeyValuePair(Of String, Byte())("text/html", Encoding.ASCII.GetBytes("page"))
             d.Manual(d.BaseUrl & "slow/", 1, 3, d.Folder)
+            d.Pump(Function() d.Form.Text = "0% 001.jpg")
             d.Answer(d.Reply(DialogResult.Yes))
             d.Find(Of ComboBox)("cboURL").Text = d.BaseUrl & "page.html"
             d.Find(Of Button)("cmdGO").PerformClick()
 
             Assert.Equal({"URLs still in que.  Do you want cancel them?"}, d.Messages)
             Assert.Equal(1, d.Queued)
+            ' The transfer that was in flight is dropped, and the new URL is still fetched and shown.
+            d.Pump(Function() d.Referers.ContainsKey("/slow/001.jpg"))
+            d.Pump(Function() False, 2)
+            Assert.Equal("page", d.Find(Of TextBox)("rtxHTML").Text)
+            Assert.True(d.Find(Of TextBox)("rtxHTML").Visible)
+            Assert.Equal(0, d.Queued)
+            Assert.False(File.Exists(Path.Combine(d.Folder, "001.jpg")))
         End Using
     End Sub
 

@@ -49,21 +49,27 @@ Friend Class Driver
             Catch
                 Return
             End Try
-            Dim page As KeyValuePair(Of String, Byte()) = Nothing
-            Referers(ctx.Request.Url.AbsolutePath) = ctx.Request.Headers("Referer")
-            If ctx.Request.Url.AbsolutePath.StartsWith("/slow/") Then Threading.Thread.Sleep(1500)
-            If Pages.TryGetValue(ctx.Request.Url.AbsolutePath, page) Then
-                ctx.Response.ContentType = page.Key
-                ctx.Response.ContentLength64 = page.Value.Length
-                ctx.Response.OutputStream.Write(page.Value, 0, page.Value.Length)
-            Else
-                ctx.Response.StatusCode = 404
-            End If
-            Try
-                ctx.Response.Close()
-            Catch
-            End Try
+            Dim worker As New Threading.Thread(Sub() Respond(ctx)) With {.IsBackground = True}
+            worker.Start()
         Loop
+    End Sub
+
+    ''' <summary>Answers one request on a thread of its own, so a slow one holds up no other.</summary>
+    Private Sub Respond(ByVal ctx As HttpListenerContext)
+        Dim page As KeyValuePair(Of String, Byte()) = Nothing
+        Referers(ctx.Request.Url.AbsolutePath) = ctx.Request.Headers("Referer")
+        If ctx.Request.Url.AbsolutePath.StartsWith("/slow/") Then Threading.Thread.Sleep(1500)
+        If Pages.TryGetValue(ctx.Request.Url.AbsolutePath, page) Then
+            ctx.Response.ContentType = page.Key
+            ctx.Response.ContentLength64 = page.Value.Length
+            ctx.Response.OutputStream.Write(page.Value, 0, page.Value.Length)
+        Else
+            ctx.Response.StatusCode = 404
+        End If
+        Try
+            ctx.Response.Close()
+        Catch
+        End Try
     End Sub
 
     ''' <summary>The folder the fake yad prints, or Nothing for Cancel.</summary>

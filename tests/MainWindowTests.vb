@@ -51,6 +51,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub CharsetNameIsReadWithoutQuotesOrTrailingParametersAndAnUnknownOneFallsBack()
+        Using d As New Driver
+            Dim latin As Encoding = Encoding.GetEncoding("iso-8859-1")
+            d.Pages("/quoted.html") = New KeyValuePair(Of String, Byte())("text/html; charset=""iso-8859-1""", latin.GetBytes("caf" & ChrW(233)))
+            d.Pages("/params.html") = New KeyValuePair(Of String, Byte())("text/html; charset=iso-8859-1; format=flowed", latin.GetBytes("caf" & ChrW(233)))
+            Dim meta As String = "<meta http-equiv=""Content-Type"" content=""text/html; charset=iso-8859-1; x=y"">caf" & ChrW(233)
+            d.Pages("/meta.html") = New KeyValuePair(Of String, Byte())("text/html", latin.GetBytes(meta))
+            d.Pages("/unknown.html") = New KeyValuePair(Of String, Byte())("text/html; charset=x-no-such", Encoding.ASCII.GetBytes("plain"))
+            d.Go(d.BaseUrl & "quoted.html")
+            Assert.Equal("caf" & ChrW(233), d.Find(Of TextBox)("rtxHTML").Text)
+            d.Go(d.BaseUrl & "params.html")
+            Assert.Equal("caf" & ChrW(233), d.Find(Of TextBox)("rtxHTML").Text)
+            d.Go(d.BaseUrl & "meta.html")
+            Assert.Equal(meta, d.Find(Of TextBox)("rtxHTML").Text)
+            d.Go(d.BaseUrl & "unknown.html")
+            Assert.Equal("plain", d.Find(Of TextBox)("rtxHTML").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnparsableUrlIsReportedAndNothingIsQueued()
         Using d As New Driver
             d.Answer(d.Reply(DialogResult.OK))
