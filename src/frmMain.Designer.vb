@@ -34,7 +34,7 @@ Partial Class frmMain
     Private WithEvents Label2 As System.Windows.Forms.Label
     Private WithEvents Label1 As System.Windows.Forms.Label
     Private WithEvents lblStatus As System.Windows.Forms.Label
-    Private WithEvents lblFildDisplay As System.Windows.Forms.Label
+    Private WithEvents lblFileDisplay As System.Windows.Forms.Label
     Private WithEvents picDownLoaded As System.Windows.Forms.PictureBox
     Private WithEvents pbaDownload As System.Windows.Forms.ProgressBar
     Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
@@ -64,7 +64,7 @@ Partial Class frmMain
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.lblStatus = New System.Windows.Forms.Label
-        Me.lblFildDisplay = New System.Windows.Forms.Label
+        Me.lblFileDisplay = New System.Windows.Forms.Label
         Me.picDownLoaded = New System.Windows.Forms.PictureBox
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenu
         Me.cmnuSave = New System.Windows.Forms.MenuItem
@@ -276,17 +276,17 @@ Partial Class frmMain
         Me.lblStatus.TabIndex = 9
         Me.lblStatus.Text = "Label1"
         '
-        'lblFildDisplay
+        'lblFileDisplay
         '
-        Me.lblFildDisplay.BackColor = System.Drawing.SystemColors.Control
-        Me.lblFildDisplay.Cursor = System.Windows.Forms.Cursors.Default
-        Me.lblFildDisplay.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblFildDisplay.Location = New System.Drawing.Point(392, 464)
-        Me.lblFildDisplay.Name = "lblFildDisplay"
-        Me.lblFildDisplay.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.lblFildDisplay.Size = New System.Drawing.Size(105, 12)
-        Me.lblFildDisplay.TabIndex = 8
-        Me.lblFildDisplay.Text = "Label1"
+        Me.lblFileDisplay.BackColor = System.Drawing.SystemColors.Control
+        Me.lblFileDisplay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblFileDisplay.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblFileDisplay.Location = New System.Drawing.Point(392, 464)
+        Me.lblFileDisplay.Name = "lblFileDisplay"
+        Me.lblFileDisplay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblFileDisplay.Size = New System.Drawing.Size(105, 12)
+        Me.lblFileDisplay.TabIndex = 8
+        Me.lblFileDisplay.Text = "Label1"
         '
         'picDownLoaded
         '
@@ -338,7 +338,7 @@ Partial Class frmMain
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(514, 483)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.rtxHTML, Me.pbaDownload, Me.txtPassWord, Me.txtUserName, Me.chkAutoShutDown, Me.cboURL, Me.Frame1, Me.cmdCancel, Me.cmdSize, Me.txtHeader, Me.cmdGO, Me.lblQueCount, Me.Label2, Me.Label1, Me.lblStatus, Me.lblFildDisplay, Me.picDownLoaded})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.rtxHTML, Me.pbaDownload, Me.txtPassWord, Me.txtUserName, Me.chkAutoShutDown, Me.cboURL, Me.Frame1, Me.cmdCancel, Me.cmdSize, Me.txtHeader, Me.cmdGO, Me.lblQueCount, Me.Label2, Me.Label1, Me.lblStatus, Me.lblFileDisplay, Me.picDownLoaded})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False

@@ -77,7 +77,7 @@ Friend Class frmMain
             .Height = FORM_HEIGHT_LARGE
             .Text = FORM_CAPTION
         End With
-        With lblFildDisplay
+        With lblFileDisplay
             .Text = Nothing
         End With
 
@@ -409,7 +409,7 @@ Friend Class frmMain
 
         Dim saveDlg As SaveFileDialog = New SaveFileDialog
         With saveDlg
-            .FileName = lblFildDisplay.Text
+            .FileName = lblFileDisplay.Text
             .OverwritePrompt = True
             .CheckPathExists = True
             .ValidateNames = True
@@ -523,7 +523,7 @@ Friend Class frmMain
 
         ' TopURL, TopURLFileName and SaveFile all read the current top item, so they are used
         ' before RemoveTop.
-        lblFildDisplay.Text = mcolRequestQUE.TopURLFileName
+        lblFileDisplay.Text = mcolRequestQUE.TopURLFileName
         mcolRequestQUE.RemoveTop()
 
         DownLoadReset()
