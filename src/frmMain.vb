@@ -656,13 +656,13 @@ Friend Class frmMain
                 strHTML = System.Text.Encoding.ASCII.GetString(bytContent)
 
                 'Extract CharSet from Meta content version
-                Dim rxMatacontentVersion As New Text.RegularExpressions. _
+                Dim rxMetaContentVersion As New Text.RegularExpressions. _
                                                 Regex("<\s*meta\s*.*\s*content\s*=\s*" & _
                                                 """.*\s*charset\s*=\s*(?<1>[^"";\s]+)[^""]*"".*>", _
                                                 RegexOptions.IgnoreCase Or _
                                                 RegexOptions.Multiline)
 
-                mt = rxMatacontentVersion.Match(strHTML)
+                mt = rxMetaContentVersion.Match(strHTML)
                 If mt.Success Then
                     strCharSet = mt.Groups(1).Value
                 Else
