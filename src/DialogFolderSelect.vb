@@ -62,7 +62,7 @@ Friend Class DialogFolderSelect : Implements IDisposable
         CommonPrograms = 23
         CommonStartup = 24
         CommonDesktopDirectory = 25
-        AppDdata = 26
+        AppData = 26
         Printhood = 27
         AltStartup = 29
         CommonAltStartup = 30
